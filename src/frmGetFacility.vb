@@ -378,7 +378,7 @@ Public Class frmGetFacility
         Try
 
             'Office, County, Facility Status, EU Classification, EU Status Compliance Tracking Code
-            BindComboBox(cboCompTrackingCode, oDS, "ComplianceTracking", "NM_POLL_CLASS", "NM_POLL_CLASS")
+            BindComboBox(cboCompTrackingCode, oDS, "ComplianceTracking", "NM_POLL_CLASS", "PK_ID_POLL_CLASS")
             BindComboBox(cboCounty, oDS, "County_LU", "NM_COUNTY", "PK_ID_COUNTY")
             BindComboBox(cboEUStatus, oDS, "EU_Status_LU", "NM_STATUS", "PK_ID_STATUS")
             BindComboBox(cboEUClassification, oDS, "EU_Class_LU", "NM_EU_CLASS", "PK_ID_EU_CLASS")
@@ -833,10 +833,10 @@ Public Class frmGetFacility
             binFmt = New Formatters.Binary.BinaryFormatter
             Dim oAppStateName As New StringBuilder
             Try
-                Dim netStream As System.IO.Stream
-                netStream = New FileStream(Application.StartupPath.ToString() & "\OEXFile.bin", FileMode.Open, FileAccess.Read, FileShare.Read)
-                oAppState = CType(binFmt.Deserialize(netStream), CclsOEXAppState)
-                netStream.Close()
+                ' Using closes the file when it can't be read too, so that the save on closing can write it.
+                Using netStream As System.IO.Stream = New FileStream(Application.StartupPath.ToString() & "\OEXFile.bin", FileMode.Open, FileAccess.Read, FileShare.Read)
+                    oAppState = CType(binFmt.Deserialize(netStream), CclsOEXAppState)
+                End Using
                 Return True
             Catch ex As System.IO.FileNotFoundException
                 Return False
