@@ -18,7 +18,7 @@ Friend Module ArmsDb
         Using oConnection As New MySqlConnection(oMaria.ConnectionString)
             oConnection.Open()
             Dim strRows As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "arms-rows.sql"))
-            Using cmd As New MySqlCommand("SET SESSION sql_mode = 'ORACLE,EMPTY_STRING_IS_NULL'; " & strRows, oConnection)
+            Using cmd As New MySqlCommand(strRows, oConnection)
                 cmd.ExecuteNonQuery()
             End Using
         End Using
