@@ -1192,7 +1192,7 @@
 									oDS.Tables("worksheet").Rows.Add(drWS)
 								End If
 								iColCounter = 1
-								If iCounter > 2 Then
+								If iCounter > 1 Then
 									If blnNewLine = True Then
 										sSS = strCell10a
 									End If

@@ -59,9 +59,11 @@ Public Class ExportTests
         Assert.Equal({"1.0"}, Values(ds, "version", "APVERSION"))
         Assert.Equal({"OEX"}, Values(ds, "version", "IDKEY"))
         Assert.Equal({"Y"}, Values(ds, "Marked_Pollutant", "FL_CAP"))
-        ' The worksheet row comes from the pollutant's tab-separated formula cells.
+        ' The worksheet rows come from the pollutant's tab-separated formula cells, a line feed between rows.
         Dim oSheet As DataRow = ds.Tables("worksheet").Rows(0)
-        Assert.Equal(1, ds.Tables("worksheet").Rows.Count)
+        Assert.Equal(2, ds.Tables("worksheet").Rows.Count)
+        Dim oSheet2 As DataRow = ds.Tables("worksheet").Rows(1)
+        Assert.Equal({"2", "w1", "g10"}, {oSheet2("ID_ROW"), oSheet2("C1VALUE"), oSheet2("C10FORMULA")}.Select(Function(o) o.ToString).ToArray())
         Assert.Equal({"1", "v1", "v10", "f1", "f9", "f10"}, {oSheet("POLLUTANT_FKID"), oSheet("C1VALUE"), oSheet("C10VALUE"), oSheet("C1FORMULA"), oSheet("C9FORMULA"), oSheet("C10FORMULA")}.Select(Function(o) o.ToString).ToArray())
 
         Dim ds2 As New DataSet
