@@ -343,20 +343,22 @@ Imports System.Data
             dvCurPollutant = CreateDataViews(dspCURCodes.Tables("pollutant_code"))
             Return True
         Catch e As Exception
+            ' A failed read must not leave an object with no code tables behind.
+            Throw (e)
         End Try
     End Function
 
     Public Function MakeDV() As Boolean
-        ' This replaces the current set with a fresh copy of the revised set, so any edits held in
-        ' the current set are dropped. All six views are rebuilt afterwards because the old ones
-        ' still point at the replaced tables.
-        dspCURCodes = dspREVCodes.Copy
         ' The epascccodes query selects eight columns and MakeSICString adds one more. A count of
         ' 9 is taken to mean ID_String is already there. Calling MakeSICString again would add a
         ' duplicate column name.
         If dspREVCodes.Tables("epascccodes").Columns.Count <> 9 Then
             MakeSICString()
         End If
+        ' This replaces the current set with a fresh copy of the revised set, ID_String included,
+        ' so any edits held in the current set are dropped. All six views are rebuilt afterwards
+        ' because the old ones still point at the replaced tables.
+        dspCURCodes = dspREVCodes.Copy
         dvRevSIC = CreateDataViews(dspREVCodes.Tables("siccode"))
         dvRevSCC = CreateDataViews(dspREVCodes.Tables("epascccodes"))
         dvRevPollutant = CreateDataViews(dspREVCodes.Tables("pollutant_code"))

@@ -655,7 +655,7 @@
 			Try
 				Dim sbQry As New StringBuilder
 				Dim sbWhere As New StringBuilder
-				sbQry.Append("SELECT NULL as sic_pkid, '1' as facility_fkid, DECODE(sic.primary,'Y', '1','N', '0') sic_primary, SubStr('000)'||sic.SCD_SIC_ID,-4,4) as sic_name, NULL as modify_un, NULL as modify_dt, 'EAOR' as insert_un, sysdate as insert_dt ")
+				sbQry.Append("SELECT NULL as sic_pkid, '1' as facility_fkid, DECODE(sic.primary,'Y', '1','N', '0') sic_primary, SubStr('0000'||sic.SCD_SIC_ID,-4,4) as sic_name, NULL as modify_un, NULL as modify_dt, 'EAOR' as insert_un, sysdate as insert_dt ")
 				sbQry.AppendFormat("FROM {0}.fac_sics sic ", strIDInfoSrcARMS)
 				sbWhere.Append(" WHERE 1 = 1 ")
 				If Len(sCriteriaList(0)) > 0 Then

@@ -516,7 +516,7 @@ Partial Class frmGetFacility
         '
         'OleDbConnection1
         '
-        Me.OleDbConnection1.ConnectionString = "Provider=MSDAORA.1;Password=YOUR_PASSWORD;User ID=app_user;Data Source=orabeta"
+        Me.OleDbConnection1.ConnectionString = CType(configurationAppSettings.GetValue("ConStringEAOR", GetType(System.String)), String)
         '
         'AppInfo
         '

@@ -29,6 +29,7 @@ Public Class CodesTests
             oCodes = CType(New BinaryFormatter().Deserialize(fs), CclsCodes)
         End Using
         oCodes.MakeDV()
+        Assert.Equal("10200501", oCodes.dvCurSCC(0)("ID_String"))
         oCodes.MakeDV()
 
         ' Discontinued codes are left out; the kept SIC, SCC and pollutant rows are in the views.
@@ -47,5 +48,19 @@ Public Class CodesTests
                                          oCodes.dtpREVType, oCodes.dtpREVOfficeCounty, oCodes.dtpREVOffice}
             Assert.NotEqual(0, oTable.Rows.Count)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub GetFiles_WhenTheCodeTablesCannotBeRead_ReturnsFalseAndWritesNoFile()
+        ArmsDb.PutRows()
+        Dim strFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim oQM As New QueryManager
+        oQM.GetDTable("RENAME TABLE ARMS.SIC_CODES TO ARMS.SIC_CODES_GONE", New DataSet, "rename")
+        Try
+            Assert.False(New OEXSys().GetFiles(strFolder))
+        Finally
+            oQM.GetDTable("RENAME TABLE ARMS.SIC_CODES_GONE TO ARMS.SIC_CODES", New DataSet, "rename")
+        End Try
+        Assert.Empty(Directory.GetFiles(strFolder))
     End Sub
 End Class

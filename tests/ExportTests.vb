@@ -70,6 +70,8 @@ Public Class ExportTests
         ds2.ReadXml(Path.Combine(strFolder, "0150002.ARM"))
         Assert.Equal({"0150002"}, Values(ds2, "facility", "FACILITY_ID"))
         Assert.Equal({"Kiln"}, Values(ds2, "eu", "EU_NAME"))
+        ' A SIC code of fewer than four digits is padded with zeros.
+        Assert.Equal({"0211"}, Values(ds2, "sic", "SIC_NAME"))
         Assert.Equal({}, Values(ds2, "permitnbrs", "PERMIT_NBR"))
     End Sub
 

@@ -28,6 +28,9 @@ Public Class MainWindowTests
         Using f As New frmGetFacility
             f.Show()
             Assert.Equal("Platform: Oracle ARMS Version: 1.0", f.AppInfo.Text)
+            ' The form's own connection reads ConStringEAOR too, so it reaches the ARMS database.
+            f.OleDbConnection1.Open()
+            f.OleDbConnection1.Close()
             Dim aYears(6) As String
             For i As Integer = 0 To 6
                 aYears(i) = CStr(Now.Year - i)
