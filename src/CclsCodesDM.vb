@@ -11,7 +11,7 @@ Public Class CclsCodesDM
     Public Sub New()
     End Sub
     Public Sub New(ByVal sConnection As String)
-        oQM = New QueryManager
+        oQM = New QueryManager(sConnection)
     End Sub
     ''' <summary>
     ''' Lets callers share an existing QueryManager.

@@ -225,7 +225,7 @@
 										If bXSD Then
 											.WriteXml(strNewPath, System.Data.XmlWriteMode.WriteSchema)
 										Else
-											.WriteXml(strNewPath, System.Data.XmlWriteMode.DiffGram)
+											.WriteXml(strNewPath, System.Data.XmlWriteMode.IgnoreSchema)
 										End If
 									End If
 								Else

@@ -72,16 +72,15 @@ Public Class frmCodesSerializer
         Try
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
             Dim binSerializer As IFormatter = New BinaryFormatter
-            Dim fs As Stream
             ' The path comes from the text box, so a typed folder works as well as a browsed one;
             ' "C:\Data" becomes "C:\Data\MyCodes.bin".
             Dim strCodesFileName As String = txtGetcodes.Text.ToString & "\MyCodes.bin"
             ' FileMode.Create replaces any earlier codes file, and FileShare.None keeps others
-            ' from opening it while it is written.
-            fs = New FileStream(strCodesFileName, FileMode.Create, FileAccess.Write, FileShare.None)
-            ' Every object reachable from oCodes must be serializable, or the exception is logged.
-            binSerializer.Serialize(fs, oCodes)
-            fs.Close()
+            ' from opening it while it is written; Using closes it when the write fails too.
+            Using fs As Stream = New FileStream(strCodesFileName, FileMode.Create, FileAccess.Write, FileShare.None)
+                ' Every object reachable from oCodes must be serializable, or the exception is logged.
+                binSerializer.Serialize(fs, oCodes)
+            End Using
             ' This message is only reached once the file has been written.
             MessageBox.Show("Code file saved.", "OEX", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Close()

@@ -324,6 +324,10 @@ Public Class frmGetFacility
             End If
 
             If Not IsNull(oEAOR.strCounty) Then
+                cboCounty.Text = oEAOR.strCounty
+            End If
+
+            If Not IsNull(oEAOR.strFacilityStatus) Then
                 cboFaclStatus.Text = oEAOR.strFacilityStatus
             End If
 
@@ -344,9 +348,9 @@ Public Class frmGetFacility
             End If
 
             If Not IsNull(oEAOR.shtAORRequired) Then
-                If oEAOR.shtAORRequired = True Then
-                    Me.rbtnTitleVYes.Select()
-                ElseIf oEAOR.shtAORRequired = False Then
+                If oEAOR.shtAORRequired = 1 Then
+                    Me.rbtnAORReqYes.Select()
+                ElseIf oEAOR.shtAORRequired = 2 Then
                     Me.rbtnAORReqNo.Select()
                 End If
             End If
@@ -362,9 +366,9 @@ Public Class frmGetFacility
 
 
             If Not IsNull(oEAOR.shtOzoneSipFacility) Then
-                If oEAOR.shtOzoneSipFacility = True Then
+                If oEAOR.shtOzoneSipFacility = 1 Then
                     Me.rbtnOzoneSipFaclYes.Select()
-                ElseIf oEAOR.shtOzoneSipFacility = False Then
+                ElseIf oEAOR.shtOzoneSipFacility = 2 Then
                     Me.rbtnOzoneSipFaclNo.Select()
                 End If
             End If
@@ -906,10 +910,8 @@ Public Class frmGetFacility
     Private Sub txtEUNumber_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtEUNumber.Leave
         Try
             If txtEUNumber.Text.Length > 0 Then
-                If Not IsNumeric(txtEUNumber.Text) Then
-                    If txtEUNumber.Text.Length <> 3 Then
-                        MessageBox.Show("Only numbers are allowed in the EU number field and it must be three digits in length")
-                    End If
+                If Not IsNumeric(txtEUNumber.Text) Or txtEUNumber.Text.Length <> 3 Then
+                    MessageBox.Show("Only numbers are allowed in the EU number field and it must be three digits in length")
                 End If
             End If
         Catch ex As Exception

@@ -55,8 +55,7 @@ Public Class OEXSys
             ' to the file.
             oCodes = New CclsCodes()
             ShutDown(sPath)
-            ' ShutDown logs write errors instead of throwing, so a failed write still returns True
-            ' here.
+            ' ShutDown logs a write error and throws it on, so a failed write returns False here.
             Return True
         Catch exc As Exception
             Return False
@@ -74,15 +73,15 @@ Public Class OEXSys
     Public Sub ShutDown(ByVal sPath As String)
         Try
             Dim serializer As IFormatter = New BinaryFormatter
-            Dim fs As Stream
             Dim fn As String = sPath + "\MyCodes.bin"
             ' FileMode.Create overwrites any earlier MyCodes.bin, and FileShare.None keeps other
-            ' opens out while it is written.
-            fs = New FileStream(fn, FileMode.Create, FileAccess.Write, FileShare.None)
-            serializer.Serialize(fs, oCodes)
-            fs.Close()
+            ' opens out while it is written; Using closes it when the write fails too.
+            Using fs As Stream = New FileStream(fn, FileMode.Create, FileAccess.Write, FileShare.None)
+                serializer.Serialize(fs, oCodes)
+            End Using
         Catch exc As Exception
             LogExceptions(exc)
+            Throw
         End Try
     End Sub
     Public Sub LogExceptions(ByVal exc As Exception)
@@ -117,6 +116,9 @@ Public Class QueryManager
         Catch exc As Exception
             LogExceptions(exc)
         End Try
+    End Sub
+    Public Sub New(ByVal sConnection As String)
+        strConnectionString = sConnection
     End Sub
 
     Public Function GetDTable(ByVal sSQL As String, ByVal dsDT As DataSet, ByVal strTable As String) As DataSet
