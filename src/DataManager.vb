@@ -1140,7 +1140,7 @@
 				Dim sParsedText As String
 				Dim blnNewLine As Boolean
 				Dim iCounter As Integer
-				Dim iRowCtr As Integer
+				Dim iCellIndex As Integer
 				Dim strCell10 As String
 				Dim strCell10a As String
 				Dim aCell10() As String
@@ -1204,8 +1204,8 @@
 								drWS.Item("C0Formula") = iCounter
 								iCounter += 1
 							End If
-							iRowCtr = iColCounter + 4
-							drWS.Item(iRowCtr) = sSS.ToString
+							iCellIndex = iColCounter + 4
+							drWS.Item(iCellIndex) = sSS.ToString
 							iColCounter += 1
 						Next
 					End If

@@ -25,7 +25,7 @@ Partial Class frmCodesSerializer
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Dim appResources As System.Configuration.AppSettingsReader = New System.Configuration.AppSettingsReader
+        Dim configurationAppSettings As System.Configuration.AppSettingsReader = New System.Configuration.AppSettingsReader
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmCodesSerializer))
         Me.Label1 = New System.Windows.Forms.Label()
         Me.txtGetcodes = New System.Windows.Forms.TextBox()
@@ -40,7 +40,7 @@ Partial Class frmCodesSerializer
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(96, 48)
         Me.Label1.TabIndex = 0
-        Me.Label1.Text = CType(appResources.GetValue("Label1.Text", GetType(System.String)), String)
+        Me.Label1.Text = CType(configurationAppSettings.GetValue("Label1.Text", GetType(System.String)), String)
         '
         'txtGetcodes
         '
@@ -48,14 +48,14 @@ Partial Class frmCodesSerializer
         Me.txtGetcodes.Name = "txtGetcodes"
         Me.txtGetcodes.Size = New System.Drawing.Size(320, 20)
         Me.txtGetcodes.TabIndex = 1
-        Me.txtGetcodes.Text = CType(appResources.GetValue("txtGetcodes.Text", GetType(System.String)), String)
+        Me.txtGetcodes.Text = CType(configurationAppSettings.GetValue("txtGetcodes.Text", GetType(System.String)), String)
         '
         'cmdBrowse
         '
         Me.cmdBrowse.Location = New System.Drawing.Point(440, 16)
         Me.cmdBrowse.Name = "cmdBrowse"
         Me.cmdBrowse.TabIndex = 2
-        Me.cmdBrowse.Text = CType(appResources.GetValue("cmdBrowse.Text", GetType(System.String)), String)
+        Me.cmdBrowse.Text = CType(configurationAppSettings.GetValue("cmdBrowse.Text", GetType(System.String)), String)
         '
         'cmdOK
         '
@@ -63,7 +63,7 @@ Partial Class frmCodesSerializer
         Me.cmdOK.Location = New System.Drawing.Point(352, 48)
         Me.cmdOK.Name = "cmdOK"
         Me.cmdOK.TabIndex = 3
-        Me.cmdOK.Text = CType(appResources.GetValue("cmdOK.Text", GetType(System.String)), String)
+        Me.cmdOK.Text = CType(configurationAppSettings.GetValue("cmdOK.Text", GetType(System.String)), String)
         '
         'cmsCancel
         '
@@ -71,7 +71,7 @@ Partial Class frmCodesSerializer
         Me.cmsCancel.Location = New System.Drawing.Point(440, 48)
         Me.cmsCancel.Name = "cmsCancel"
         Me.cmsCancel.TabIndex = 4
-        Me.cmsCancel.Text = CType(appResources.GetValue("cmsCancel.Text", GetType(System.String)), String)
+        Me.cmsCancel.Text = CType(configurationAppSettings.GetValue("cmsCancel.Text", GetType(System.String)), String)
         '
         'frmCodesSerializer
         '

@@ -477,7 +477,7 @@ Public Class frmGetFacility
         End Try
     End Sub
 
-    'this function is used by the txtAIRSID.leave event 
+    'this function is used by the txtAIRSID.Validating event
     Private Function IsInList(ByVal sDigit As String) As Boolean
         Dim iDigit As Integer
         Try
@@ -867,18 +867,18 @@ Public Class frmGetFacility
     End Sub
 
     Private Sub rbtnAORReqNo_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtnAORReqNo.CheckedChanged
-        Dim strBlank As String = "Please be aware that this selection may cause a large number of files to be extracted.  " & _
+        Dim strWarning As String = "Please be aware that this selection may cause a large number of files to be extracted.  " & _
         "If you are not sure of this selection, please select AOR Required Yes."
         Try
             If rbtnAORReqNo.Checked = True Then
-                MessageBox.Show(strBlank, "EAOR", MessageBoxButtons.OK)
+                MessageBox.Show(strWarning, "EAOR", MessageBoxButtons.OK)
             End If
         Catch ex As Exception
             LogExceptions(ex)
         End Try
     End Sub
 
-    Private Sub txtAIRSID_Leave(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtAIRSID.Validating
+    Private Sub txtAIRSID_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtAIRSID.Validating
         'If there are seven digits the third digit has to be in the list of allowed value 1,3,5,7,9
         Try
             If Len(txtAIRSID.Text) > 0 Then
