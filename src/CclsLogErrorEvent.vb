@@ -8,7 +8,7 @@ Namespace OEX.Common
     ''' </summary>
     Public Class CclsLogErrorEvent
         Public Sub LogErr(ByVal exc As Exception)
-            Dim strLogFile As String = Application.StartupPath.ToString() & "\OEXErrorLog.xml"
+            Dim strLogFile As String = Application.StartupPath & "\OEXErrorLog.xml"
             Dim oSerializer As New XmlSerializer(GetType(CclsCustomErros))
             Dim oLog As New CclsCustomErros
             If File.Exists(strLogFile) Then

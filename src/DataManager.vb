@@ -216,7 +216,7 @@
 							If blnHasEU Then
 								If Len(sPath) = 11 Then
 									If ValidateFileExists(strNewPath) Then
-										Dim ans As DialogResult = MessageBox.Show("The following file exists " & sPath.ToString & ". Do you wish to overwrite the file? Click Yes to overwrite or No to skip this file.", "ARM File Exists", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
+										Dim ans As DialogResult = MessageBox.Show("The following file exists " & sPath & ". Do you wish to overwrite the file? Click Yes to overwrite or No to skip this file.", "ARM File Exists", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
 										If ans = DialogResult.No Then
 											blnSaveFile = False
 										End If
@@ -230,7 +230,7 @@
 									End If
 								Else
 									If ValidateFileExists(sPath) Then
-										Dim ans As DialogResult = MessageBox.Show("The following file exists " & sPath.ToString & ". Do you wish to overwrite the file? Click Yes to overwrite or No to skip this file.", "ARM File Exists", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
+										Dim ans As DialogResult = MessageBox.Show("The following file exists " & sPath & ". Do you wish to overwrite the file? Click Yes to overwrite or No to skip this file.", "ARM File Exists", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
 										If ans = DialogResult.No Then
 											blnSaveFile = False
 										End If
@@ -424,7 +424,7 @@
 				sbQry.Append(" AND aors.EU_EMISSION_UNIT_ID = eu.EMISSION_UNIT_ID ")
 				sbQry.Append(" AND aors.AF_ARMS_FACILITY_ID = fac.ARMS_FACILITY_ID ")
 				sbQry.Append(" AND ( eu.TC_TYPE_ID not between 12.01 and 12.03 OR eu.TC_TYPE_ID is null ) AND ( eu.TC_TYPE_ID not between 12.05 and 12.99 OR eu.TC_TYPE_ID is null ) ")
-				sbQry.AppendFormat(" AND aors.year = {0} ", Me.ReportYear.ToString)
+				sbQry.AppendFormat(" AND aors.year = {0} ", Me.ReportYear)
 				If Len(sAIRSFacilityId) > 0 Then
 					sbQry.AppendFormat(" AND fac.ARMS_FACILITY_ID = '{0}' ", sAIRSFacilityId)
 				End If
@@ -875,7 +875,7 @@
 				strBuilder3.Append(" AND seg.ASP_AOR_SIP_ID = ap.ASP_AOR_SIP_ID ")
 				strBuilder3.Append(" AND seg.ASP_AOR_SIP_ID = sip.AOR_SIP_ID ")
 				strBuilder3.Append(" AND seg.ESC_EPA_SCC_ID = ap.ESC_EPA_SCC_ID ")
-				strBuilder3.AppendFormat(" AND sip.year = {0}", (Me.PreviousReportYear.ToString + 1))
+				strBuilder3.AppendFormat(" AND sip.year = {0}", (Me.PreviousReportYear + 1))
 				strBuilder3.Append(" AND sip.EU_EMISSION_UNIT_ID = eu.EMISSION_UNIT_ID ")
 				strBuilder3.Append(" AND ap.aor_poll_type <> 'A' ")
 				strBuilder3.Append(" AND ap.aor_poll_type = 'P' ")
@@ -891,7 +891,7 @@
 				strBuilder5.Append(" AND ap.PLC_POLLUTANT_ID = oz.PLC_POLLUTANT_ID (+) ")
 				strBuilder5.Append(" AND ap.ESC_EPA_SCC_ID = oz.ESC_EPA_SCC_ID (+) ")
 				strBuilder5.Append(" and ap.ASP_AOR_SIP_ID = oz.ASP_AOR_SIP_ID (+) ")
-				strBuilder5.AppendFormat(" AND sip.year = {0}", (Me.PreviousReportYear.ToString + 1))
+				strBuilder5.AppendFormat(" AND sip.year = {0}", (Me.PreviousReportYear + 1))
 				strBuilder5.Append(" AND sip.EU_EMISSION_UNIT_ID = eu.EMISSION_UNIT_ID ")
 				strBuilder5.Append(" AND ap.aor_poll_type <> 'A' ")
 				strBuilder5.Append(" AND ap.aor_poll_type = 'S' ")
@@ -1002,7 +1002,7 @@
 
 				sbQry1.Append(sbQry2.ToString)
 
-				Return oQm.GetDTable(sbQry1.ToString.ToString, oDS, sTName)
+				Return oQm.GetDTable(sbQry1.ToString, oDS, sTName)
 			Catch exc As Exception
 				Throw exc
 			End Try
@@ -1032,7 +1032,7 @@
 				sbWhere.Append(" AND aors.EU_EMISSION_UNIT_ID = eu.EMISSION_UNIT_ID ")
 				sbWhere.Append(" AND aors.AF_ARMS_FACILITY_ID = fac.ARMS_FACILITY_ID ")
 				sbWhere.Append(" AND ( eu.TC_TYPE_ID not between 12.01 and 12.03 OR eu.TC_TYPE_ID is null ) AND ( eu.TC_TYPE_ID not between 12.05 and 12.99 OR eu.TC_TYPE_ID is null ) ")
-				sbWhere.AppendFormat(" AND aors.year = {0} ", Me.ReportYear.ToString)
+				sbWhere.AppendFormat(" AND aors.year = {0} ", Me.ReportYear)
 				If Len(sCriteriaList(0)) > 0 Then
 					sbWhere.AppendFormat(" AND fac.ARMS_FACILITY_ID = '{0}' ", sCriteriaList(0))
 				End If
@@ -1179,7 +1179,7 @@
 									strCell10 = aCell10(0)
 									strCell10a = aCell10(1)
 									sSS = strCell10
-									drWS.Item("C10Formula") = sSS.ToString
+									drWS.Item("C10Formula") = sSS
 								Else
 									blnNewLine = False
 								End If
@@ -1205,7 +1205,7 @@
 								iCounter += 1
 							End If
 							iCellIndex = iColCounter + 4
-							drWS.Item(iCellIndex) = sSS.ToString
+							drWS.Item(iCellIndex) = sSS
 							iColCounter += 1
 						Next
 					End If

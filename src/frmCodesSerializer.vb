@@ -74,7 +74,7 @@ Public Class frmCodesSerializer
             Dim binSerializer As IFormatter = New BinaryFormatter
             ' The path comes from the text box, so a typed folder works as well as a browsed one;
             ' "C:\Data" becomes "C:\Data\MyCodes.bin".
-            Dim strCodesFileName As String = txtGetcodes.Text.ToString & "\MyCodes.bin"
+            Dim strCodesFileName As String = txtGetcodes.Text & "\MyCodes.bin"
             ' FileMode.Create replaces any earlier codes file, and FileShare.None keeps others
             ' from opening it while it is written; Using closes it when the write fails too.
             Using fs As Stream = New FileStream(strCodesFileName, FileMode.Create, FileAccess.Write, FileShare.None)

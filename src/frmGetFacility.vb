@@ -217,9 +217,9 @@ Public Class frmGetFacility
 
 
             If Len(cboReportDate.Text) = 0 Then
-                oEAOR.strYear = Format(DatePart(DateInterval.Year, Now), "").ToString
+                oEAOR.strYear = Format(DatePart(DateInterval.Year, Now), "")
             Else
-                oEAOR.strYear = cboReportDate.Text.ToString
+                oEAOR.strYear = cboReportDate.Text
             End If
 
             If cboCounty.Text <> "" Then
@@ -462,7 +462,7 @@ Public Class frmGetFacility
                 .Description = "Select the location to create the Arms file."
                 .ShowDialog()
 
-                If .Foldername <> CStr(Nothing) Then
+                If .Foldername <> Nothing Then
                     txtBrowser.Text = .Foldername
                     BrowseFolder = .Foldername
 
@@ -648,7 +648,7 @@ Public Class frmGetFacility
     Private Function IsNull(ByVal sText As String) As Boolean
         Try
             If Not sText = "" And _
-                Not sText = CStr(Nothing) And _
+                Not sText = Nothing And _
                 sText.Length > 0 Then
                 Return False
             End If
@@ -748,10 +748,10 @@ Public Class frmGetFacility
             BuildOracleSQLCriteria()
             If Len(EUWhereClause) > 0 Then
                 'added Extension parameter and ShowXSD option
-                oSys.GetFacilities(cboReportDate.Text.ToString - 1, FaclWhereClause, EUWhereClause, BrowseFolder, Extension, ShowXSD, AIRSID)
+                oSys.GetFacilities(cboReportDate.Text - 1, FaclWhereClause, EUWhereClause, BrowseFolder, Extension, ShowXSD, AIRSID)
             Else
                 'added Extension parameter and ShowXSD option
-                oSys.GetFacilities(cboReportDate.Text.ToString - 1, FaclWhereClause, BrowseFolder, Extension, ShowXSD, AIRSID)
+                oSys.GetFacilities(cboReportDate.Text - 1, FaclWhereClause, BrowseFolder, Extension, ShowXSD, AIRSID)
             End If
 
             If Not _NoFacilitiesToDownload Then
@@ -838,7 +838,7 @@ Public Class frmGetFacility
             Dim oAppStateName As New StringBuilder
             Try
                 ' Using closes the file when it can't be read too, so that the save on closing can write it.
-                Using netStream As System.IO.Stream = New FileStream(Application.StartupPath.ToString() & "\OEXFile.bin", FileMode.Open, FileAccess.Read, FileShare.Read)
+                Using netStream As System.IO.Stream = New FileStream(Application.StartupPath & "\OEXFile.bin", FileMode.Open, FileAccess.Read, FileShare.Read)
                     oAppState = CType(binFmt.Deserialize(netStream), CclsOEXAppState)
                 End Using
                 Return True
@@ -857,7 +857,7 @@ Public Class frmGetFacility
         Try
             Dim binFmt As New BinaryFormatter()
             Dim sb As New StringBuilder
-            sb.Append(Application.StartupPath.ToString() & "\OEXFile.bin")
+            sb.Append(Application.StartupPath & "\OEXFile.bin")
             Dim netStream As New FileStream(sb.ToString, FileMode.Create, FileAccess.Write, FileShare.None)
             binFmt.Serialize(netStream, oAppState)
             netStream.Close()
@@ -883,7 +883,7 @@ Public Class frmGetFacility
         Try
             If Len(txtAIRSID.Text) > 0 Then
                 If txtAIRSID.Text.Length = 7 Then
-                    If IsNumeric(txtAIRSID.Text.ToString) Then
+                    If IsNumeric(txtAIRSID.Text) Then
                         'IF the third digit is not in the allowed values raise an error message
                         If Not IsInList(txtAIRSID.Text.Substring(2, 1)) Then
                             MessageBox.Show("The AIRS ID must be 7 digits in length, must be numeric and the third digit must be an odd number.")
@@ -1047,13 +1047,13 @@ Public Class frmGetFacility
 
     Private Function Validate_Path(ByVal path As String) As Boolean
         btnOk.Enabled = False
-        If txtBrowser.Text.ToString.Length > 0 Then
-            If Not Directory.Exists(txtBrowser.Text.ToString) Then
+        If txtBrowser.Text.Length > 0 Then
+            If Not Directory.Exists(txtBrowser.Text) Then
                 Return False
             End If
         End If
 
-        BrowseFolder = txtBrowser.Text.ToString
+        BrowseFolder = txtBrowser.Text
         If Microsoft.VisualBasic.Right(BrowseFolder, 1) <> "\" Then
             BrowseFolder = BrowseFolder + "\"
         End If

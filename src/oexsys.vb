@@ -132,7 +132,7 @@ Public Class QueryManager
             With dbAdapter
                 .SelectCommand = New OleDbCommand
                 .SelectCommand.Connection = dbConnection
-                .SelectCommand.CommandText = sSQL.ToString()
+                .SelectCommand.CommandText = sSQL
                 .SelectCommand.CommandType = CommandType.Text
             End With
             ' Fills the table named strTable inside the caller's dataset, so repeated calls can
