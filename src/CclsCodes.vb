@@ -371,8 +371,7 @@ Imports System.Data
         Try
             ' The view has no filter or sort, so it shows every row of the table and follows later
             ' changes to it.
-            Dim oDV As New DataView(oDT)
-            Return oDV
+            Return New DataView(oDT)
         Catch e As Exception
             Throw (e)
         End Try

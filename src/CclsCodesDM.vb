@@ -22,8 +22,6 @@ Public Class CclsCodesDM
     'Get code table get codes for lookups,comboxes,ect.
     Public Function GetCodeTables() As DataSet
         Dim dsCodeTables As DataSet
-        Dim oDTColumnHdr As New DataTable
-        Dim oDRColumnsToHide As DataRow
         dsCodeTables = New DataSet
 
         Dim strTable As String = "statuscode"

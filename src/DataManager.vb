@@ -182,7 +182,6 @@
 				Me.FilePath = sPath
 				Dim oDsList As New DataSet
 				Dim oDr As DataRow
-				Dim oDs2 As New DataSet
 
 				If Len(sFaclWhere) > 0 Then
 					If Me.AirsID = "" Then
@@ -282,13 +281,6 @@
 			Dim sbWhere As New System.Text.StringBuilder
 			Dim dsFacilities As New DataSet
 			Try
-				Dim sbDateFrom As New System.Text.StringBuilder
-				sbDateFrom.Append("01-JAN-")
-				sbDateFrom.Append(ReportYear)
-				Dim sbDateTo As New System.Text.StringBuilder
-				sbDateTo.Append("31-DEC-")
-				sbDateTo.Append(ReportYear)
-
 				sbQuery.Append(" Select * ")
 				sbQuery.AppendFormat(" FROM {0}.Arms_Facilities ", strIDInfoSrcARMS)
 				sbWhere.Append(" WHERE 1 = 1 ")
@@ -325,13 +317,6 @@
 			Dim sbWhere As New System.Text.StringBuilder
 			Dim dsFacilities As New DataSet
 			Try
-				Dim sbDateFrom As New System.Text.StringBuilder
-				sbDateFrom.Append("01-JAN-")
-				sbDateFrom.Append(ReportYear)
-				Dim sbDateTo As New System.Text.StringBuilder
-				sbDateTo.Append("31-DEC-")
-				sbDateTo.Append(ReportYear)
-
 				sbQuery.Append(" Select * ")
 				sbQuery.AppendFormat(" FROM {0}.Arms_Facilities ", strIDInfoSrcARMS)
 				sbWhere.Append(" WHERE 1 = 1 ")
@@ -348,8 +333,6 @@
 		Private Function GetFacilityFile(ByVal oDR As System.Data.DataRow, ByVal sEUWhere As String, ByVal sPath As String) As DataSet
 			Try
 				Dim dsFile As New DataSet
-				Dim ssEUColSkip As String = ""
-				ssEUColSkip = sEUWhere
 				Dim sLocalCritList() As String
 				sLocalCritList = GetSubmissionKey(oDR, CStr(400))
 				dsFile = GetSubmission(dsFile, "submission", sLocalCritList)
@@ -362,22 +345,22 @@
 				sLocalCritList = GetSICKey(oDR)
 				dsFile = GetSIC(dsFile, "sic", sLocalCritList)
 				sLocalCritList = GetEUKey(oDR)
-				dsFile = GetEU(dsFile, "eu", ssEUColSkip, sLocalCritList)
+				dsFile = GetEU(dsFile, "eu", sEUWhere, sLocalCritList)
 				sLocalCritList = GetSCCKey(oDR)
-				dsFile = GetSCC(dsFile, "scc", ssEUColSkip, sLocalCritList)
+				dsFile = GetSCC(dsFile, "scc", sEUWhere, sLocalCritList)
 				sLocalCritList = GetPollutantKey(oDR)
-				dsFile = GetPollutant(dsFile, "pollutant", ssEUColSkip, sLocalCritList)
+				dsFile = GetPollutant(dsFile, "pollutant", sEUWhere, sLocalCritList)
 				sLocalCritList = GetPermitNbrsKey(oDR)
-				dsFile = GetPermitNbrs(dsFile, "permitnbrs", ssEUColSkip, sLocalCritList)
+				dsFile = GetPermitNbrs(dsFile, "permitnbrs", sEUWhere, sLocalCritList)
 				sLocalCritList = GetOperatingScheduleKey(oDR)
-				dsFile = GetOperatingSchedule(dsFile, "operatingschedule", ssEUColSkip, sLocalCritList)
+				dsFile = GetOperatingSchedule(dsFile, "operatingschedule", sEUWhere, sLocalCritList)
 				sLocalCritList = GetControl_EquipKey(oDR)
-				dsFile = GetControl_Equip(dsFile, "control_equip", ssEUColSkip, sLocalCritList)
+				dsFile = GetControl_Equip(dsFile, "control_equip", sEUWhere, sLocalCritList)
 				sLocalCritList = GetVersionKey(oDR)
 				dsFile = GetVersion(dsFile, "version", sLocalCritList)
 				dsFile = GetWS(dsFile, "worksheet")
 				sLocalCritList = GetMarkedPollKey(oDR)
-				dsFile = GetMarkedPoll(dsFile, sLocalCritList, "Marked_Pollutant", ssEUColSkip)
+				dsFile = GetMarkedPoll(dsFile, sLocalCritList, "Marked_Pollutant", sEUWhere)
 
 				If Not UniqueEUPK(dsFile) Then
 					Throw New Exception("The EU Primary Key is not unique.")
@@ -799,8 +782,7 @@
 					Next
 				Next
 
-				Dim dt As New DataTable
-				dt = ods5.Tables(0).Copy
+				Dim dt As DataTable = ods5.Tables(0).Copy
 				oDS.Tables.Add(dt)
 				Return oDS
 			Catch exc As Exception
@@ -829,7 +811,6 @@
 				Dim strBuilder4 As StringBuilder
 				Dim strBuilder5 As StringBuilder
 				Dim strBuilder6 As StringBuilder
-				Dim strSQL As String
 				Dim ds2 As New DataSet
 				Dim ds3 As New DataSet
 				Dim dt As DataTable
@@ -855,8 +836,6 @@
 				End If
 				strBuilder4.Append(" ORDER BY EU.EU_NUMBER ASC ")
 				strBuilder.Append(strBuilder4.ToString.ToUpper)
-				ds2 = New DataSet
-				strSQL = strBuilder.ToString()
 				ds2 = oQm.GetDTable(strBuilder.ToString.ToUpper, ds2, sTName)
 				Dim col2(1) As DataColumn
 				col2(0) = ds2.Tables("pollutant").Columns("pollutant_pkid")
@@ -899,7 +878,6 @@
 				strBuilder5.Append(" AND ( eu.TC_TYPE_ID not between 12.01 and 12.03 OR eu.TC_TYPE_ID is null ) AND ( eu.TC_TYPE_ID not between 12.05 and 12.99 OR eu.TC_TYPE_ID is null ) ")
 				strBuilder5.Append(" order by eu_number ")
 				strBuilder2.Append(strBuilder5.ToString)
-				ds3 = New DataSet
 				ds3 = oQm.GetDTable(strBuilder2.ToString.ToUpper, ds3, sTName)
 				Dim col2a(1) As DataColumn
 				col2a(0) = ds3.Tables(0).Columns("pollutant_pkid")
@@ -934,7 +912,6 @@
 						Next
 					Next
 				End If
-				dt = New DataTable
 				dt = ds2.Tables(0).Copy
 				oDS.Tables.Add(dt)
 				Dim ctr As Integer = 0
@@ -985,8 +962,7 @@
 				sbQry2.AppendFormat(" FROM {0}.PA_PROJECT_PULL pa , {1}.PERMIT_EUS pe, {1}.EMISSION_UNITS eu , {1}.arms_facilities fac ", strIDInfoSrcPA, strIDInfoSrcARMS)
 				sbWhere5.Append(" WHERE 1=1 AND fac.arms_facility_id = eu.AF_ARMS_FACILITY_ID AND pe.PPP1_PROJECT_PULL_ID  = pa.PROJECT_PULL_ID AND pe.eu_emission_unit_id = eu.emission_unit_id AND ( eu.TC_TYPE_ID not between 12.01 and 12.03 OR eu.TC_TYPE_ID is null ) AND ( eu.TC_TYPE_ID not between 12.05 and 12.99 OR eu.TC_TYPE_ID is null ) AND (pa.ISSUED_DATE IS NOT NULL AND pa.EXPIRATION_DATE IS NOT NULL)   ")
 
-				Dim strThisDate As System.DateTime = System.DateTime.Now
-				Dim strCurrentDate As String = strThisDate.ToString("dd-MMM-yyyy")
+				Dim strCurrentDate As String = System.DateTime.Now.ToString("dd-MMM-yyyy")
 				sbWhere5.AppendFormat(" AND (pa.EXPIRATION_DATE > TO_DATE('{0}', 'DD-MON-YYYY')) ", strCurrentDate)
 
 				sbWhere5.Append(" AND EU.EU_NUMBER IS NOT NULL ")
@@ -1137,11 +1113,9 @@
 				Dim strQuery As New StringBuilder
 				Dim sSS As String
 				Dim rgxSS As Regex
-				Dim sParsedText As String
 				Dim blnNewLine As Boolean
 				Dim iCounter As Integer
 				Dim iCellIndex As Integer
-				Dim strCell10 As String
 				Dim strCell10a As String
 				Dim aCell10() As String
 				Dim aSS() As String
@@ -1154,13 +1128,11 @@
 				strQuery.Append("FROM dual ")
 				oDS = oQm.GetDTable(strQuery.ToString.ToUpper, oDS, sTName)
 				oDS.Tables("worksheet").Rows.RemoveAt(0)
-				drPol = oDS.Tables("pollutant").NewRow
 				For Each drPol In oDS.Tables("pollutant").Rows
 					ipolPK = CType(drPol.Item("pollutant_pkid"), Integer)
 					sSS = drPol.Item("act_ann_emis_formulass").ToString
 					rgxSS = New Regex("([\+\-\*\=\/])")
-					sParsedText = rgxSS.Replace(sSS, " ${1} ")
-					sSS = sParsedText
+					sSS = rgxSS.Replace(sSS, " ${1} ")
 					If sSS.Length > 0 Then
 						aSS = sSS.Split(Chr(9))
 						iColCounter = 1
@@ -1176,9 +1148,8 @@
 								aCell10 = sSS.Split(Chr(10))
 								If aCell10.Length = 2 Then
 									blnNewLine = True
-									strCell10 = aCell10(0)
+									sSS = aCell10(0)
 									strCell10a = aCell10(1)
-									sSS = strCell10
 									drWS.Item("C10Formula") = sSS
 								Else
 									blnNewLine = False
@@ -1568,10 +1539,6 @@
 			Dim oDs2 As DataSet
 			Dim oDT As DataTable
 			Try
-
-				oDs2 = New DataSet
-				oDC = New DataColumn
-				oDT = New DataTable
 
 				oDs2 = oDS.Clone
 

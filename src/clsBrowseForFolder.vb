@@ -58,10 +58,7 @@ Public Class clsBrowseForFolder
 
     Public WriteOnly Property Style() As eStyle
         Set(ByVal Value As eStyle)
-            Dim mvarStyle As eStyle
-            mvarStyle = Value
-
-            Select Case mvarStyle
+            Select Case Value
                 Case eStyle.BrowseForComputer
                     mStyle = System.Windows.Forms.Design.FolderNameEditor.FolderBrowserStyles.BrowseForComputer
 
@@ -94,10 +91,7 @@ Public Class clsBrowseForFolder
 
     Public WriteOnly Property StartLocation() As eStartLocation
         Set(ByVal Value As eStartLocation)
-            Dim mvarStartLocation As eStartLocation
-            mvarStartLocation = Value
-
-            Select Case mvarStartLocation
+            Select Case Value
                 Case eStartLocation.Desktop
 
                     mStartLocation = System.Windows.Forms.Design.FolderNameEditor.FolderBrowserFolder.Desktop

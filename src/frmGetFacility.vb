@@ -403,8 +403,7 @@ Public Class frmGetFacility
         Try
             Dim ctl As Control
 
-            Dim oDS As New DataSet
-            oDS = oSys.GetComboTables()
+            Dim oDS As DataSet = oSys.GetComboTables()
             LoadComboMaster(oDS)
 
             For Each ctl In gbFacilityQuery.Controls
@@ -835,7 +834,6 @@ Public Class frmGetFacility
         Try
             Dim binFmt As IFormatter
             binFmt = New Formatters.Binary.BinaryFormatter
-            Dim oAppStateName As New StringBuilder
             Try
                 ' Using closes the file when it can't be read too, so that the save on closing can write it.
                 Using netStream As System.IO.Stream = New FileStream(Application.StartupPath & "\OEXFile.bin", FileMode.Open, FileAccess.Read, FileShare.Read)
@@ -856,9 +854,7 @@ Public Class frmGetFacility
     Public Sub SaveAppState()
         Try
             Dim binFmt As New BinaryFormatter()
-            Dim sb As New StringBuilder
-            sb.Append(Application.StartupPath & "\OEXFile.bin")
-            Dim netStream As New FileStream(sb.ToString, FileMode.Create, FileAccess.Write, FileShare.None)
+            Dim netStream As New FileStream(Application.StartupPath & "\OEXFile.bin", FileMode.Create, FileAccess.Write, FileShare.None)
             binFmt.Serialize(netStream, oAppState)
             netStream.Close()
         Catch ex As Exception

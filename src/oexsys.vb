@@ -28,8 +28,7 @@ Public Class OEXSys
 
     Public Function GetFacilities(ByVal sReportYear As String, ByVal sFaclWhere As String, ByVal sPath As String, ByVal sExtension As String, ByVal bXSD As Boolean, ByVal sAirsID As String) As DataSet
         Try
-            Dim dsData As DataSet = New DataSet
-            dsData = oDM.GetFacilityMaster_A(sReportYear, sFaclWhere, sPath, sExtension, bXSD, sAirsID)
+            Dim dsData As DataSet = oDM.GetFacilityMaster_A(sReportYear, sFaclWhere, sPath, sExtension, bXSD, sAirsID)
             ' Copies the DataManager's NoEU after the query so callers read it from this object.
             NoEU = oDM.NoEU
             Return dsData
@@ -39,7 +38,7 @@ Public Class OEXSys
     End Function
     Public Function GetFacilities(ByVal sReportYear As String, ByVal sFaclWhere As String, ByVal sEUWhere As String, ByVal sPath As String, ByVal sExtension As String, ByVal bXSD As Boolean, ByVal sAIRsID As String) As DataSet
         Try
-            Dim dsData As DataSet = New DataSet
+            Dim dsData As DataSet
             ' Clears NoEU first so the value copied afterwards comes only from this query.
             oDM.NoEU = ""
             dsData = oDM.GetFacilityMaster(sReportYear, sFaclWhere, sEUWhere, sPath, sExtension, bXSD, sAIRsID)
@@ -63,8 +62,7 @@ Public Class OEXSys
     End Function
     Public Function GetComboTables() As DataSet
         Try
-            Dim dsCodes As DataSet = oDM.GetComboTables()
-            Return dsCodes
+            Return oDM.GetComboTables()
         Catch exc As Exception
             Throw exc
         End Try
