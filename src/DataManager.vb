@@ -1134,7 +1134,7 @@
 					rgxSS = New Regex("([\+\-\*\=\/])")
 					sSS = rgxSS.Replace(sSS, " ${1} ")
 					If sSS.Length > 0 Then
-						aSS = sSS.Split(Chr(9))
+						aSS = sSS.Split(ControlChars.Tab)
 						iColCounter = 1
 						iCounter = 2
 						drWS = oDS.Tables("WorkSheet").NewRow
@@ -1145,7 +1145,7 @@
 						strCell10a = ""
 						For Each sSS In aSS
 							If iColCounter = 20 Then
-								aCell10 = sSS.Split(Chr(10))
+								aCell10 = sSS.Split(ControlChars.Lf)
 								If aCell10.Length = 2 Then
 									blnNewLine = True
 									sSS = aCell10(0)
