@@ -140,7 +140,7 @@ Public Class CclsOptions
     Public Const TBL_PERMITNBRS As String = "permitnbrs"
     Public Const TBL_OPERATINGSCHEDULE As String = "operatingschedule"
     Public Const TBL_CONTROL_EQUIP As String = "control_equip"
-    'Name Month 3 tables, other tables names are as above
+    'Table names (TBL_NM_); the other tables' names are as above
     Public Const TBL_NM_WORKSHEET As String = "worksheet"
     Public Const TBL_NM_POLLUTANT As String = "pollutant"
     Public Const TBL_NM_EU As String = "eu"
@@ -320,7 +320,6 @@ Public Class CclsOptions
 #End Region
 
 #Region "Worksheet Field Names"
-    'Name Month 3 additions
     Public Const FLD_NM_SCC_PKID As String = "scc_pkid"
     Public Const FLD_NM_SCC_ID As String = "scc_id"
     Public Const FLD_NM_SCC_COMMENT As String = "scc_comment"
