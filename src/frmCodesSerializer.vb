@@ -5,7 +5,7 @@ Imports System.Runtime.Serialization
 Public Class frmCodesSerializer
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
+#Region " Objects "
 
     Private oCodes As New CclsCodes
     Private oSys As New OEXSys

@@ -49,7 +49,7 @@ Public Class frmGetFacility
         End Set
     End Property
 
-    Private Property GetYear() As String
+    Private Property ReportYear() As String
         Get
             Return oEAOR.strYear
         End Get
